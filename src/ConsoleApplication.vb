@@ -282,8 +282,8 @@ Public Class ConsoleApplication
             Return 1
         End If
         '
-        Dim fileNames_LUI() As String = Directory.GetFiles(pathLANLAVIKFolder, "crblui*.cl1")
-        Dim fileNames_SIG() As String = Directory.GetFiles(pathLANLAVIKFolder, "crbsig*.cl1")
+        Dim fileNames_LUI() As String = Directory.GetFiles(pathLANLAVIKFolder, "CRBlui*.cl1")
+        Dim fileNames_SIG() As String = Directory.GetFiles(pathLANLAVIKFolder, "CRBsig*.cl1")
         ' LUI and SIG files are paired by index. This relies on both directory listings coming
         ' back in matching order, with equal counts.
         If (fileNames_LUI.Length = 0) Or (fileNames_SIG.Length = 0) OrElse (fileNames_LUI.Length <> fileNames_SIG.Length) Then
@@ -377,7 +377,7 @@ Public Class ConsoleApplication
             Dim ladVersions() As String = Split(versions, ",")
             For vkVersion As Integer = 0 To ladVersions.Length - 1
                 Dim version As Integer = CInt(ladVersions(vkVersion))
-                Dim Pfad As String = Me.conLANLAVIKOnline.NPKKapitelverzeichnis(language, version, pathLANLAVIKFolder)
+                Dim Pfad As String = Me.conLANLAVIKOnline.NPKKapitelVerzeichnis_DateiPfad(language, version, pathLANLAVIKFolder)
                 ' Skips versions whose chapter list already exists, and connects only on the first
                 ' missing one.
                 If IO.File.Exists(Pfad) Then Continue For

@@ -215,8 +215,8 @@ Partial Public Class Form1
 
         ' Connect expects these two files in the folder built from the current language and test
         ' code. Changing either setting points Connect at a different folder.
-        licenseFilename = Combine(Folder, "crblui1.cl1")
-        signatureFilename = Combine(Folder, "crbsig1.cl1")
+        licenseFilename = Combine(Folder, "CRBlui1.cl1")
+        signatureFilename = Combine(Folder, "CRBsig1.cl1")
 
         LANLAVIKOnline_Connect = LANLAVIKOnline.Connect(licenseFilename, signatureFilename, WorkstationID)
     End Function

@@ -510,7 +510,7 @@ Partial Public Class Form1
 
         ' Strips the 4 characters of ".cc1" and appends ".ccz.bin".
         CCZDatei = CC1Datei.Substring(0, CC1Datei.Length - 4) & ".ccz.bin"
-        Dim CCZ As New COMBase.vbxZipFile7z
+        Dim CCZ As New vbxZipFile7z
         CCZ.CreateZipFile(CCZDatei, CC1Datei)
         'Sicherungsdatei löschen.
         File.Delete(CC1Datei)
