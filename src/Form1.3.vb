@@ -649,10 +649,10 @@ Partial Public Class Form1
         lblFortschritt.Text = ""
         lblFortschritt.Refresh()
 
-        ' Removes the CRLF added by the last AppendLine, so Split does not produce an empty last
+        ' Removes the line end added by the last AppendLine, so Split does not produce an empty last
         ' element that would sort to the top.
-        sb.Remove(sb.Length - 2, 2)
-        Dim aTxt() As String = Split(sb.ToString, vbNewLine)
+        sb.Remove(sb.Length - Environment.NewLine.Length, Environment.NewLine.Length)
+        Dim aTxt() As String = Split(sb.ToString, Environment.NewLine)
         ' The zero-padded numbers keep numeric order under the string sort, for example "041"
         ' comes before "101".
         Array.Sort(aTxt)

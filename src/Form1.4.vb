@@ -353,8 +353,8 @@ Partial Public Class Form1
                 Dim DateiOnline As String = "http://drawings.example/ProgBin_Bau/LANLAVIK/Drawings/" & QuellDateiName
                 Dim readbytes_Online() As Byte = wbcCRBonline.DownloadData(DateiOnline)
                 Dim readbytes_Neu() As Byte = File.ReadAllBytes(QuellDatei)
-                AbleichMitOnline = True
-                If readbytes_Online.Length = readbytes_Neu.Length Then
+                AbleichMitOnline = (readbytes_Online.Length = readbytes_Neu.Length)
+                If AbleichMitOnline Then
                     For ibyte As Integer = 0 To readbytes_Online.Length - 1
                         If readbytes_Online(ibyte) <> readbytes_Neu(ibyte) Then
                             AbleichMitOnline = False
@@ -527,7 +527,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub BFZ_Downloaden(Optional alleBFZ As Boolean = False)
-        Stop
+
+        Dim Ordner As String = LANLAVIKFolder_for_tests2
+        If String.IsNullOrEmpty(Ordner) Then Exit Sub
+
+        If LANLAVIKOnline_Connect(WorkstationID, Ordner) <> 0 Then Stop : Exit Sub
+
+        If GesamtesJahrAufbereiten_BFZ(Ordner, LANLAVIKSprache, LANLAVIKJahr, alleBFZ) Then Exit Sub
+
+        MsgBox("Die Aufbereitung (Download) der Blickfangzeichnungen ist fertig.", MsgBoxStyle.Information)
     End Sub
 
     Private Sub btnNSR_Click(sender As Object, e As EventArgs) Handles btnNSR.Click
@@ -599,7 +607,7 @@ Partial Public Class Form1
         For iGruppe As Integer = 0 To NPKKKV3.Dok.Body.Gliederungen.Gliederung.Length - 1
             Dim Gruppe As Integer = CInt(NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).Nummer)
             ' Line feeds inside texts become NBSP (Chr(160)) so each entry stays on one line when
-            ' the builder is split on CRLF below.
+            ' the builder is split into lines below.
             Dim GruppeText As String = Replace(NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).Text, vbLf, Chr(160))
             stbNPKAllesNummern.AppendLine(Gruppe.ToString("D3") & vbTab & vbTab & GruppeText)
             For iUGruppe As Integer = 0 To NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung.Length - 1
@@ -659,8 +667,8 @@ Partial Public Class Form1
         Next
 
         'Datei für die Verlinkung der Dokumente defnieren.
-        stbNPKAllesNummern.Remove(stbNPKAllesNummern.Length - 2, 2)
-        Dim NPKallesNummernSplit() As String = Split(stbNPKAllesNummern.ToString, vbCrLf)
+        stbNPKAllesNummern.Remove(stbNPKAllesNummern.Length - Environment.NewLine.Length, Environment.NewLine.Length)
+        Dim NPKallesNummernSplit() As String = Split(stbNPKAllesNummern.ToString, Environment.NewLine)
         Array.Sort(NPKallesNummernSplit)
 
         'DateiNamen vorbereiten
