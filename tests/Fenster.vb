@@ -2,15 +2,15 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Form1 as the program shows it (ProgramWithDialogue True), with a WinForms timer that reads every
-''' message box while it is open and answers it: with the next queued answer, else with its first
-''' button (OK, Yes).
+''' message box while it is open and answers it: with the button named by the next queued answer,
+''' else with its first button (OK, Yes).
 ''' </summary>
 Public Class Fenster
     Implements IDisposable
 
     Public ReadOnly Form As Form1
     Public ReadOnly Meldungen As New List(Of String)
-    Public ReadOnly Antworten As New Queue(Of DialogResult)
+    Public ReadOnly Antworten As New Queue(Of String)
     Private ReadOnly Uhr As New Timer With {.Interval = 50}
     Private ReadOnly Beantwortet As New HashSet(Of Form)
 
@@ -30,8 +30,8 @@ Public Class Fenster
             Beantwortet.Add(box)
             Meldungen.Add(CStr(Feld(box, "msgbox_text")))
             Dim knoepfe() As Button = CType(Feld(box, "buttons"), Button()).Where(Function(k) k IsNot Nothing).ToArray()
-            Dim antwort As DialogResult = If(Antworten.Count > 0, Antworten.Dequeue(), knoepfe(0).DialogResult)
-            knoepfe.First(Function(k) k.DialogResult = antwort).PerformClick()
+            Dim antwort As String = If(Antworten.Count > 0, Antworten.Dequeue(), knoepfe(0).Text)
+            knoepfe.First(Function(k) k.Text = antwort).PerformClick()
         Next
     End Sub
 
