@@ -70,7 +70,6 @@ Public Class KonsoleTests
 
     <Fact>
     Public Sub Parameterpruefungen_von_Main()
-        Dim fehlerdatei As String = Path.Combine(Ordner, "fileError.txt")
         Assert.Null(Konsole(Ordner, {"pathLANLAVIKFolder = " & Ordner, "command = tanzen"}))
         Assert.Null(Konsole(Ordner, {"workstationID = ws1", "pathLANLAVIKFolder = " & Ordner, "command = tanzen"}, New String("0"c, 30)))
         Assert.Null(Konsole(Ordner, {"workstationID = ws1", "pathLANLAVIKFolder = " & Ordner, "command = tanzen"}, Pruefstring() & "0"))
