@@ -22,14 +22,14 @@ Public Class ConsoleApplication
                 Exit Sub
             End If
             '
-            workstationID = p_GetPar("workstationID")
-            If String.IsNullOrEmpty(workstationID) Then
-                p_WriteError("Fehler", "Workstation-ID nicht angegeben.")
+            fileError = p_GetPar("fileError")
+            If String.IsNullOrEmpty(fileError) Then
                 Exit Sub
             End If
             '
-            fileError = p_GetPar("fileError")
-            If String.IsNullOrEmpty(fileError) Then
+            workstationID = p_GetPar("workstationID")
+            If String.IsNullOrEmpty(workstationID) Then
+                p_WriteError("Fehler", "Workstation-ID nicht angegeben.")
                 Exit Sub
             End If
             ' Writes a neutral status first, so the result file exists even if the command ends
@@ -284,8 +284,10 @@ Public Class ConsoleApplication
         '
         Dim fileNames_LUI() As String = Directory.GetFiles(pathLANLAVIKFolder, "CRBlui*.cl1")
         Dim fileNames_SIG() As String = Directory.GetFiles(pathLANLAVIKFolder, "CRBsig*.cl1")
-        ' LUI and SIG files are paired by index. This relies on both directory listings coming
-        ' back in matching order, with equal counts.
+        ' LUI and SIG files are paired by index: both listings are sorted, so CRBlui<n> goes with
+        ' CRBsig<n>. The counts must be equal.
+        Array.Sort(fileNames_LUI)
+        Array.Sort(fileNames_SIG)
         If (fileNames_LUI.Length = 0) Or (fileNames_SIG.Length = 0) OrElse (fileNames_LUI.Length <> fileNames_SIG.Length) Then
             p_WriteError("LUI's", "Fehlende oder unkorrekte LUI's.")
             Return 1

@@ -125,11 +125,11 @@ Partial Public Class Form1
             End If
 
             Zeilenanzahl = Zeilen.Length
-            ' Only the last line is dropped, and only when it is blank or starts with character 26
-            ' (the DOS end-of-file mark). OrElse keeps Asc from running on an empty line, where it
-            ' would throw.
+            ' Only the last line is dropped, and only when it is blank or starts with byte 26 (the
+            ' DOS end-of-file mark), as code page 850 decodes it. OrElse keeps the index from
+            ' running on an empty line, where it would throw.
             If String.IsNullOrEmpty(Zeilen(Zeilenanzahl - 1).Trim) OrElse
-               Asc(Zeilen(Zeilenanzahl - 1)) = 26 Then Zeilenanzahl -= 1
+               Zeilen(Zeilenanzahl - 1)(0) = System.Text.Encoding.GetEncoding(850).GetChars(New Byte() {26})(0) Then Zeilenanzahl -= 1
 
             If Zeilenanzahl < 1 Then
                 Zeilen = Nothing

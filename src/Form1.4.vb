@@ -102,7 +102,7 @@ Partial Public Class Form1
         If My.Application.ProgramWithDialogue Then
             'ZielDateien (.txt) kreieren
             ZielDateiCab_txt = Path.Combine(Ordner, "(txt)" & DateiNameCab_ohne_bin & ".txt")
-            Dim Inhaltcab As String = File.ReadAllText(QuellDatei)
+            Dim Inhaltcab As String = File.ReadAllText(QuellDatei, Encoding.GetEncoding(850))
             File.WriteAllText(ZielDateiCab_txt, Inhaltcab)
         End If
 

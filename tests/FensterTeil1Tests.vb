@@ -132,6 +132,7 @@ Public Class FensterTeil1Tests
         AlleDateien("BHB2520", "111100 211 Räumung" & vbCrLf & "113100 212" & vbCrLf)
         Assert.Equal({"Die Aufbereitung der Verbindungsdatei NPK zu BKP ist fertig."}, F.Klick(F.Form.btnCRBxxAufbereitenVerbBKP))
         Assert.Equal("111100 211 Räumung" & vbLf & "113100 212" & vbLf, Lesen("CC1", "LANLAVIK20de_fvnb.cc1.bin"))
+        Assert.Equal("111100 211 Räumung" & vbCrLf & "113100 212" & vbCrLf, File.ReadAllText(Path.Combine(Ordner, "(txt)LANLAVIK20de_vnb.cc1.txt")))
         Dim aus As String = NeuerOrdner()
         Assert.True(New vbxCabFile().ExtractFile(Path.Combine(Ordner, "CC1", "LANLAVIK20de_vnb.cc1.bin"), "f", aus))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Ordner, "Alle Dateien", "BHB2520")), File.ReadAllBytes(Path.Combine(aus, "f")))

@@ -125,6 +125,7 @@ Public Class FensterTeil2Tests
     <Fact>
     Public Sub PRD_Datei_aus_PRD2510_und_PRD2520()
         Schreiben850(Path.Combine(Ordner, "PRD2510"), "241100" & "Beton" & vbCrLf)
+        File.AppendAllText(Path.Combine(Ordner, "PRD2510"), ChrW(26) & vbCrLf, Encoding.ASCII)
         Schreiben850(Path.Combine(Ordner, "PRD2520"), "X1 Kategorie" & vbCrLf)
         Assert.Equal({"OK, die PRD-Datei erstellt."}, F.Klick(F.Form.btnPRD2510))
         Dim erwartet As String = "." & vbLf & "241100" & vbTab & "Beton" & New String(CChar(vbTab), 9) & vbLf & "." & vbLf & "X1 Kategorie".PadRight(22) & vbLf & "." & vbLf

@@ -70,12 +70,13 @@ Public Class KonsoleTests
 
     <Fact>
     Public Sub Parameterpruefungen_von_Main()
-        Assert.Null(Konsole(Ordner, {"pathLANLAVIKFolder = " & Ordner, "command = tanzen"}))
         Assert.Null(Konsole(Ordner, {"workstationID = ws1", "pathLANLAVIKFolder = " & Ordner, "command = tanzen"}, New String("0"c, 30)))
         Assert.Null(Konsole(Ordner, {"workstationID = ws1", "pathLANLAVIKFolder = " & Ordner, "command = tanzen"}, Pruefstring() & "0"))
         Dim fehlt As String = Path.Combine(Ordner, "fehlt")
         Assert.Equal("Der Ordner existiert nicht." & vbLf & "Ordner: " & fehlt & vbLf,
                      Konsole(Ordner, {"workstationID = ws1", "pathLANLAVIKFolder = " & fehlt, "command = tanzen"}))
+        Assert.Equal("Fehler" & vbLf & "Workstation-ID nicht angegeben." & vbLf,
+                     Konsole(Ordner, {"pathLANLAVIKFolder = " & Ordner, "command = tanzen"}))
     End Sub
 
 End Class
