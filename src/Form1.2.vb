@@ -275,10 +275,10 @@ Partial Public Class Form1
         folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Get Kapitelnummer:
-        kapitelNr = CInt(Val(Me.tbxKapitelNr.Text))
+        kapitelNr = CInt(Math.Max(Math.Min(Val(Me.tbxKapitelNr.Text), 800), 0))
 
-        ' The chapter number must be 100 to 799. This is checked before connecting, and empty text
-        ' gives 0, which is rejected.
+        ' The chapter number must be 100 to 799. This is checked before connecting; empty text
+        ' gives 0 and a longer number 800, which are both rejected.
         If kapitelNr < 100 Or kapitelNr > 799 Then Debugger.Break() : Exit Sub
 
 

@@ -41,9 +41,9 @@ Partial Public Class Form1
                 Dim OffsetText As String = Nothing
                 Dim ZeileNr_PRD2550 As Integer
                 ' Looks up the PRD2550 record whose first 6 characters match this record's key.
-                ' The first match wins; later duplicates are ignored.
+                ' The first match wins; later duplicates are ignored, and shorter lines never match.
                 For ZeileNr_PRD2550 = 0 To Zeilenanzahl_PRD2550 - 1
-                    If Zeilen_PRD2550(ZeileNr_PRD2550).Substring(0, 6) = Zeile_PRD2510.Substring(0, 6) Then
+                    If Strings.Left(Zeilen_PRD2550(ZeileNr_PRD2550), 6) = Zeile_PRD2510.Substring(0, 6) Then
                         OffsetText = Zeilen_PRD2550(ZeileNr_PRD2550).Substring(6)
                         Exit For
                     End If

@@ -163,7 +163,7 @@ Partial Public Class Form1
                 Next
             End If
         Next
-        Debugger.Break()
+        If Debugger.IsAttached Then Debugger.Break()
 
         ' Ausgabe summieren
         lblFortschritt.Text = ""
@@ -188,7 +188,7 @@ Partial Public Class Form1
             End If
         Next
 
-        Debugger.Break()
+        If Debugger.IsAttached Then Debugger.Break()
 
         ' Ausgabe anzeigen
         MsgBox(txtRundssch)

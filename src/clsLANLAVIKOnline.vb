@@ -660,7 +660,9 @@ Public Class clsLANLAVIKOnline
         ' "…\agd123.tif" becomes "…\agd123.jpg.bin".
         Dim f$ = System.IO.Path.ChangeExtension(pathFile, "jpg") & ".bin"
         fctn1.Save(f, System.Drawing.Imaging.ImageFormat.Jpeg)
-
+        fctn1.Dispose()
+        fctn0.Dispose()
+        fms.Dispose()
 
     End Sub
     Private Sub Speichere_Blickfangzeichnung_eps(pathFile$, Bytes() As Byte)
@@ -1488,11 +1490,11 @@ Public Class clsLANLAVIKOnline
                 Reihenfolge = Reihenfolge & vbCrLf & CodeOrig & vbTab
             End If
             Reihenfolge = Reihenfolge & vbTab & x.Position(i).Text & vbCrLf
-            ' Equal codes fail too, so codes must strictly increase. On failure a message box is
-            ' shown and Stop breaks into the debugger.
+            ' Equal codes fail too, so codes must strictly increase. On failure, in dialogue mode
+            ' only, a message box is shown and Stop breaks into the debugger.
             If CodeOrig <= CodeLastZuvor Then
-                MsgBox("A C H T U N G" & vbCrLf & "Reihenfolge stimmt nicht!", MsgBoxStyle.Critical)
-                Stop
+                If My.Application.ProgramWithDialogue Then MsgBox("A C H T U N G" & vbCrLf & "Reihenfolge stimmt nicht!", MsgBoxStyle.Critical)
+                If My.Application.ProgramWithDialogue Then Stop
             End If
             CodeLastZuvor = CodeOrig
         Next i
@@ -1629,10 +1631,15 @@ Public Class clsLANLAVIKOnline
             Me.ErrorText = $"Ordner:  {ZielPath}" & vbCrLf & "Der Ordner ist bereits vorhanden."
             Return -2
         End If
-        System.IO.Directory.CreateDirectory(ZielPath)
 
         Dim vf As ch.crbonline.crbpartner.LANLAVIKFile()
         vf = mLANLAVIKOnline.downloadAllFiles(SprComboKt, Versionsjahr)
+        If vf Is Nothing Then
+            Me.ErrorTitle = ErrorTitle
+            Me.ErrorText = "Problem beim Download."
+            Return 1
+        End If
+        System.IO.Directory.CreateDirectory(ZielPath)
         Dim f As ch.crbonline.crbpartner.LANLAVIKFile, ff$
         For Each f In vf
             ff = System.IO.Path.Combine(ZielPath, f.name)

@@ -87,16 +87,14 @@ Public Class vbxCabFile
                 ASCText &= """" & ArrPfadeAuszupackendeDateien(i) & """ """ & ArrDateinamenImCABFile(i) & """" & vbNewLine
             Next
 
-            ' ASCII-Datei speichern
+            ' ASCII-Datei speichern (ANSI-Codepage, wie makecab sie liest)
             pathTempFile = Path.GetTempFileName()
-            File.WriteAllText(pathTempFile, ASCText)
+            File.WriteAllText(pathTempFile, ASCText, System.Text.Encoding.Default)
 
-            ' Makecab ausführen
-            If Shell("CMD /C makecab /F """ & pathTempFile & """ >nul", vbHide, True, 1800000) <> 0 Then
-                Return False
-            Else
-                Return True
-            End If
+            ' Makecab ausführen; Erfolg nur mit Exit-Code 0 innerhalb der Wartezeit
+            Using prc As Process = Process.Start(New ProcessStartInfo("CMD", "/C makecab /F """ & pathTempFile & """ >nul") With {.UseShellExecute = False, .CreateNoWindow = True})
+                Return prc.WaitForExit(1800000) AndAlso prc.ExitCode = 0
+            End Using
 
         Catch ex As Exception
             Return False

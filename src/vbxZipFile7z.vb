@@ -33,7 +33,7 @@ Public Class vbxZipFile7z
         ' Programmparameter
         Dim Parameter As String
         ' The quotes around each path keep spaces from splitting the arguments.
-        Dim x As String() = {q(pathProgFile), "a", "-tzip", q(ZipFile), q(FileToAdd), "-mx"}
+        Dim x As String() = {"a", "-tzip", q(ZipFile), q(FileToAdd), "-mx"}
         Parameter = Join(x)
 
         ' Programm starten
@@ -59,7 +59,7 @@ L0:
         Dim Parameter As String
         ' "-o" must be joined to the folder with no space. "-y" answers every prompt, so the
         ' hidden process does not wait for input. "e" drops stored folder paths.
-        Dim x As String() = {q(pathProgFile), "e", q(ZipFile), "-o" & q(ToFolder), q(FileToExtract), "-y"}
+        Dim x As String() = {"e", q(ZipFile), "-o" & q(ToFolder), q(FileToExtract), "-y"}
         Parameter = Join(x)
 
         If Me.ShellComputeProgram(Parameter, 30000) Then
@@ -86,12 +86,13 @@ L0:
 
     Private Function ShellComputeProgram(ByVal Command As String, ByVal Timeout As Integer) As Boolean
         Try
-            ' Shell returns 0 only when the process exits within Timeout milliseconds. An
-            ' exception, such as a missing executable, also gives False.
-            Dim rc As Integer = Shell(Command, vbHide, True, Timeout)
-            If rc = 0 Then
-                Return True
-            End If
+            ' True only when 7-Zip exits within Timeout milliseconds with exit code 0; a process
+            ' still running then is killed. An exception, such as a missing executable, also gives
+            ' False.
+            Using prc As Process = Process.Start(New ProcessStartInfo(pathProgFile, Command) With {.UseShellExecute = False, .CreateNoWindow = True})
+                If prc.WaitForExit(Timeout) Then Return prc.ExitCode = 0
+                prc.Kill()
+            End Using
         Catch ex As Exception
         End Try
         Return False

@@ -30,6 +30,7 @@ Public Class DateiformateTests
         Dim bytes() As Byte = File.ReadAllBytes(datei)
         Assert.Equal(New Byte() {67, 67}, bytes.Take(2).ToArray())
         Assert.Equal(text, lizenz.LANLAVIKFileLic_Load(datei))
+        Assert.False(New vbxZipFile7z().ExtractFile(Path.Combine(Ordner, "fehlt.cl1"), "f", Ordner))
     End Sub
 
     <Fact>
@@ -47,6 +48,7 @@ Public Class DateiformateTests
         Assert.Equal("erste Datei", File.ReadAllText(Path.Combine(ziel, "eins")))
         Assert.Equal("zweite Datei", File.ReadAllText(Path.Combine(ziel, "zwei")))
         Assert.False(cab.ExtractFile(kabinett, "drei", ziel))
+        Assert.False(cab.MakeCab(Path.Combine(Ordner, "fehlt.cab"), Path.Combine(Ordner, "fehlt.txt"), "f"))
     End Sub
 
 End Class

@@ -91,6 +91,9 @@ Public Class FensterTeil2Tests
         Assert.Equal(7, Namen(Path.Combine(Ordner, "Alle Dateien")).Length)
         Assert.Equal(-2, F.Online.Download_AllFilesOldStyle("de", 2020, Ordner, "Alle Dateien"))
         Assert.EndsWith("Der Ordner ist bereits vorhanden.", F.Online.ErrorText)
+        Assert.Equal(1, F.Online.Download_AllFilesOldStyle("fr", 2020, Ordner, "Tous les fichiers"))
+        Assert.Equal("Problem beim Download.", F.Online.ErrorText)
+        Assert.False(Directory.Exists(Path.Combine(Ordner, "Tous les fichiers")))
     End Sub
 
     <Fact>
@@ -124,11 +127,13 @@ Public Class FensterTeil2Tests
 
     <Fact>
     Public Sub PRD_Datei_aus_PRD2510_und_PRD2520()
-        Schreiben850(Path.Combine(Ordner, "PRD2510"), "241100" & "Beton" & vbCrLf)
+        Schreiben850(Path.Combine(Ordner, "PRD2510"), "241100" & "Beton" & vbCrLf & "241200" & "Stahl" & vbCrLf)
         File.AppendAllText(Path.Combine(Ordner, "PRD2510"), ChrW(26) & vbCrLf, Encoding.ASCII)
         Schreiben850(Path.Combine(Ordner, "PRD2520"), "X1 Kategorie" & vbCrLf)
+        Schreiben850(Path.Combine(Ordner, "PRD2550"), "241100" & "Hinweis" & vbCrLf & vbCrLf & vbCrLf)
         Assert.Equal({"OK, die PRD-Datei erstellt."}, F.Klick(F.Form.btnPRD2510))
-        Dim erwartet As String = "." & vbLf & "241100" & vbTab & "Beton" & New String(CChar(vbTab), 9) & vbLf & "." & vbLf & "X1 Kategorie".PadRight(22) & vbLf & "." & vbLf
+        Dim erwartet As String = "." & vbLf & "241100" & vbTab & "Beton" & New String(CChar(vbTab), 8) & "Hinweis" & vbTab & vbLf &
+            "241200" & vbTab & "Stahl" & New String(CChar(vbTab), 9) & vbLf & "." & vbLf & "X1 Kategorie".PadRight(22) & vbLf & "." & vbLf
         Assert.Equal(erwartet, Katalogdatei.LANLAVIKFileCat_Load(Path.Combine(Ordner, "LANLAVIK20de_pr.cc1")))
         Assert.Equal(erwartet.Replace(vbLf, vbCrLf), File.ReadAllText(Path.Combine(Ordner, "(txt)LANLAVIK20de_pr.cc1.txt")))
     End Sub

@@ -106,12 +106,11 @@ Module Program
                 Return $"<downloadFileResult>{Convert.ToBase64String(File.ReadAllBytes(datei))}</downloadFileResult>"
             Case "downloadAllFiles"
                 Dim ordner As String = Path.Combine(Store, "files", wert("language") & "_" & wert("year"))
+                If Not Directory.Exists(ordner) Then Return ""
                 Dim sb As New StringBuilder("<downloadAllFilesResult>")
-                If Directory.Exists(ordner) Then
-                    For Each datei In Directory.GetFiles(ordner).OrderBy(Function(d) d, StringComparer.Ordinal)
-                        sb.Append($"<LANLAVIKFile><name>{SecurityElement(Path.GetFileName(datei))}</name><contents>{Convert.ToBase64String(File.ReadAllBytes(datei))}</contents></LANLAVIKFile>")
-                    Next
-                End If
+                For Each datei In Directory.GetFiles(ordner).OrderBy(Function(d) d, StringComparer.Ordinal)
+                    sb.Append($"<LANLAVIKFile><name>{SecurityElement(Path.GetFileName(datei))}</name><contents>{Convert.ToBase64String(File.ReadAllBytes(datei))}</contents></LANLAVIKFile>")
+                Next
                 Return sb.Append("</downloadAllFilesResult>").ToString()
         End Select
         Dim schluessel As String = String.Join("_", werte.Select(Function(w) w.InnerText).Where(Function(t) t <> ""))
