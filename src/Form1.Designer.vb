@@ -1,5 +1,26 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form1
     Inherits System.Windows.Forms.Form
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' components stays Nothing when the designer added no non-visual components. When
+            ' disposing is False the call comes from the finalizer, and other managed objects must
+            ' not be touched then.
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            ' Runs in Finally so the base form still releases its window handle and controls even
+            ' if disposing the component container throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
 
     'HINWEIS: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
     'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
@@ -1103,5 +1124,103 @@ Partial Class Form1
         Me.PerformLayout()
 
     End Sub
+
+    Friend WithEvents NPKLizenzierung As System.Windows.Forms.Button
+    Friend WithEvents NPKKapitelVerzeichnis As System.Windows.Forms.Button
+    Friend WithEvents NPKKapitel As System.Windows.Forms.Button
+    Friend WithEvents Anmelden As System.Windows.Forms.Button
+    Friend WithEvents BKP As System.Windows.Forms.Button
+    Friend WithEvents EKG As System.Windows.Forms.Button
+    Friend WithEvents eBKP As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblFortschritt As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents btnCRBxxAufbereiten As System.Windows.Forms.Button
+    Friend WithEvents tbxCRBxxLizenznummer As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents tbxCRBxxKundennummer As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents tbxCRBxxJahr As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents rbnCRBxxEn As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnCRBxxIt As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnCRBxxFr As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnCRBxxDe As System.Windows.Forms.RadioButton
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents btnDrawing As System.Windows.Forms.Button
+    Friend WithEvents btnXXX2510 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents tbxLicenseID As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents tbxCustomerID As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents tbxJahr As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents rbnEn As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnIt As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnFr As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnDe As System.Windows.Forms.RadioButton
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents btnPRD2510 As System.Windows.Forms.Button
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents btnAllFilesOldStyle As System.Windows.Forms.Button
+    Friend WithEvents btnPRDnewStyle As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnUmspeichernCC1CCZ As System.Windows.Forms.Button
+    Friend WithEvents tbxCCZtempFolder As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents lblUmspeichernCC1CCZ_Fortschritt As System.Windows.Forms.Label
+    Friend WithEvents btnBFZ As System.Windows.Forms.Button
+    Friend WithEvents btnBFZ_alle As System.Windows.Forms.Button
+    Friend WithEvents btnNSR As System.Windows.Forms.Button
+    Friend WithEvents btnBHB2520 As System.Windows.Forms.Button
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents btnCRBxxAufbereitenBFZ As System.Windows.Forms.Button
+    Friend WithEvents btnCRBxxAufbereitenVerbBKP As System.Windows.Forms.Button
+    Friend WithEvents btnCRBxxAufbereitenNSR As System.Windows.Forms.Button
+    Friend WithEvents btnCRBxxAufbereitenPRD As System.Windows.Forms.Button
+    Friend WithEvents btnCRBxxAufbereitenBFZabgleichen As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents tbxFolderLANLAVIKOnline As System.Windows.Forms.TextBox
+    Friend WithEvents lblCRBxxOrdner As System.Windows.Forms.Label
+    Friend WithEvents lblFolder As System.Windows.Forms.Label
+    Friend WithEvents btnSIATEST As System.Windows.Forms.Button
+    Friend WithEvents btnReinerTextpositionsast As System.Windows.Forms.Button
+    Friend WithEvents tbxKapitelNr As System.Windows.Forms.TextBox
+    Friend WithEvents tbxTestcode As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents btnCRBxxGeBKP As Button
+    Friend WithEvents btnCRBxxGEKG As Button
+    Friend WithEvents btnCRBxxGBKP As Button
+    Friend WithEvents tbxCRBxxGLizenznummer As TextBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents tbxCRBxxGKundennummer As TextBox
+    Friend WithEvents Label23 As Label
+    Friend WithEvents rbnCRBxxGEn As RadioButton
+    Friend WithEvents rbnCRBxxGIt As RadioButton
+    Friend WithEvents rbnCRBxxGFr As RadioButton
+    Friend WithEvents rbnCRBxxGDe As RadioButton
+    Friend WithEvents Label24 As Label
+    Friend WithEvents lblCRBxxGOrdner As Label
+    Friend WithEvents tbxCRBxxGJahr As TextBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents btnArbStatEinlesen As Button
+    Friend WithEvents tbxArbStatLizenznummer As TextBox
+    Friend WithEvents Label25 As Label
+    Friend WithEvents tbxArbStatKundennummer As TextBox
+    Friend WithEvents Label26 As Label
+    Friend WithEvents btnArbStatAbmelden As Button
+    Friend WithEvents tbxArbStatCode As TextBox
+    Friend WithEvents Label27 As Label
+    Friend WithEvents Label28 As Label
+    Friend WithEvents Label29 As Label
 
 End Class
