@@ -860,3 +860,30 @@ Namespace ch.crbonline.connect
         End Property
     End Class
 End Namespace
+
+Namespace ch.crbonline.connect
+    
+    ''' <summary>
+    ''' Each delegate here is the event type for one asynchronous call's completion. Its e argument
+    ''' carries the outcome, and the sender is the raising object.
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1038.0")>  _
+    Public Delegate Sub getLicenceIDsCompletedEventHandler(ByVal sender As Object, ByVal e As getLicenceIDsCompletedEventArgs)
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1038.0")>  _
+    Public Delegate Sub getLicenceInfoCompletedEventHandler(ByVal sender As Object, ByVal e As getLicenceInfoCompletedEventArgs)
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1038.0")>  _
+    Public Delegate Sub getLicenceUnlockInfoCompletedEventHandler(ByVal sender As Object, ByVal e As getLicenceUnlockInfoCompletedEventArgs)
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1038.0")>  _
+    Public Delegate Sub getSubscribedWorkStationsCompletedEventHandler(ByVal sender As Object, ByVal e As getSubscribedWorkStationsCompletedEventArgs)
+    
+    ''' <summary>
+    ''' This operation returns no value, so its handler receives the plain AsyncCompletedEventArgs.
+    ''' That type has no Result to read, only Error, Cancelled and UserState.
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1038.0")>  _
+    Public Delegate Sub unSubscribeWorkStationCompletedEventHandler(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+    
+End Namespace
