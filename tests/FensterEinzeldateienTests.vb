@@ -2,7 +2,7 @@
 ''' Form1, group "Tests und Einzeldateien (\x)": folder main folder\2020\x\de. The login buttons end
 ''' at the refused login; their work behind it runs through the function each button calls next.
 ''' </summary>
-Public Class FensterTeil2Tests
+Public Class FensterEinzeldateienTests
     Implements IClassFixture(Of StandIn), IDisposable
 
     Private ReadOnly Hauptordner As String = NeuerOrdner()

@@ -3,7 +3,7 @@
 ''' and "Umspeicherung in CCZ-Dateien": buttons clicked, and the work behind the refused login through
 ''' the form's own worker functions. Folder: main folder\2020\de.
 ''' </summary>
-Public Class FensterTeil1Tests
+Public Class FensterAufbereitungTests
     Implements IClassFixture(Of StandIn), IDisposable
 
     Private ReadOnly StandIn As StandIn
