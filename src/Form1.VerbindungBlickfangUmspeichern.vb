@@ -5,7 +5,6 @@ Imports System.Windows.Forms
 Imports System.Net.Sockets
 Imports System.Net
 Imports System.IO
-Imports COMBase
 
 
 Partial Public Class Form1
@@ -13,7 +12,6 @@ Partial Public Class Form1
 
     Dim LANLAVIKOnline As New clsLANLAVIKOnline
 
-    'Teil1 mit Buttons
     Private Sub btnCRBxxAufbereitenVerbBKP_Click(sender As Object, e As EventArgs) Handles btnCRBxxAufbereitenVerbBKP.Click
         ' Any exception in the steps ends with this one generic message. The exception details are
         ' not shown.
