@@ -9,9 +9,7 @@ Partial Public Class Form1
     ''' The result has three blocks, each opened by a line holding only ".", and a closing "." line;
     ''' all lines end in vbLf. Returns Nothing when PRD2510 or PRD2520 cannot be read.
     ''' </summary>
-    Private Function PRDFile_createContent(ByVal DateiPRD2510 As String, ByVal DateiPRD2520 As String, ByVal DateiPRD2550 As String)
-
-        Dim ErgebnisText As String
+    Private Function PRDFile_createContent(ByVal DateiPRD2510 As String, ByVal DateiPRD2520 As String, ByVal DateiPRD2550 As String) As String
 
         Dim Zeilen_PRD2510() As String = Nothing
         Dim Zeilenanzahl_PRD2510 As Integer
@@ -93,9 +91,7 @@ Partial Public Class Form1
 
         sb.Append("." & vbLf)
 
-        ErgebnisText = sb.ToString
-
-        Return ErgebnisText
+        Return sb.ToString
 
     End Function
 
@@ -290,7 +286,6 @@ Partial Public Class Form1
             For i = 0 To files.Length - 1
                 System.IO.File.Delete(files(i))
             Next
-            files = Nothing
         End If
 
         If LANLAVIKOnline.Register(Kundennummer, Lizenznummer, WorkstationID, WorkstationName, Anmeldeordner, 1) <> 0 Then
@@ -431,7 +426,7 @@ Partial Public Class Form1
 
         Dim OrdnerCC1 As String
 
-        Dim PRDerstelltTxt As Object
+        Dim PRDerstelltTxt As String
         Dim PRD2510 As String = System.IO.Path.Combine(OrdnerAlleDateien, "PRD2510")
         Dim PRD2520 As String = System.IO.Path.Combine(OrdnerAlleDateien, "PRD2520")
         Dim PRD2550 As String = System.IO.Path.Combine(OrdnerAlleDateien, "PRD2550")
@@ -460,15 +455,13 @@ Partial Public Class Form1
         ' dialogue.
         If My.Application.ProgramWithDialogue Then
             Dim PRDTextFileName As String = System.IO.Path.Combine(Ordner, "(txt)" & PRDSaveFileName & ".txt")
-            Dim PRDNewText As Object = PRDerstelltTxt.Replace(vbLf, vbNewLine)
+            Dim PRDNewText As String = PRDerstelltTxt.Replace(vbLf, vbNewLine)
             System.IO.File.WriteAllText(PRDTextFileName, PRDNewText)
         End If
 
         PRDSaveFileName = String.Format("LANLAVIK{0}{1}_pr.cc1", Jahr Mod 100, Sprache)
-        OrdnerCC1 = System.IO.Path.Combine(Ordner, "CC1")
         PRDBinFileName = System.IO.Path.Combine(OrdnerCC1, PRDSaveFileName & ".bin")
 
-        Dim PRDfolder2 As New clsLANLAVIKFileCatalogue
         ErrCode = PRDfolder.LANLAVIKFileCat_Save(PRDBinFileName, PRDerstelltTxt)
         If ErrCode <> 0 Then
             MsgBox("Fehler beim Speichern der PRD-Datei.", MsgBoxStyle.OkOnly)
@@ -478,7 +471,7 @@ Partial Public Class Form1
 
         If My.Application.ProgramWithDialogue Then
             Dim PRDTextFileName As String = System.IO.Path.Combine(Ordner, "(txt)" & PRDSaveFileName & ".txt")
-            Dim PRDNewText As Object = PRDerstelltTxt.Replace(vbLf, vbNewLine)
+            Dim PRDNewText As String = PRDerstelltTxt.Replace(vbLf, vbNewLine)
             System.IO.File.WriteAllText(PRDTextFileName, PRDNewText)
         End If
 

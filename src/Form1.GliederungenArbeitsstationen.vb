@@ -353,7 +353,6 @@ Partial Public Class Form1
             MsgBox("Fehler: Kein Einlesen von sBKP-T.", vbExclamation)
             Exit Sub
         End If
-        If rc2 <> 0 Then Exit Sub
 
         MsgBox("OK, eBKP eingelesen und aufbereitet.", vbOKOnly)
     End Sub

@@ -89,8 +89,7 @@ Partial Public Class Form1
         'Zieldateien .cab kreieren
         Dim DateiNameCab_ohne_bin As String =
             String.Format("LANLAVIK{0:D2}{1}_vnb.cc1", Jahr Mod 100, Sprache)
-        Dim CC1OrdnerCab As String = Path.Combine(Ordner, "CC1")
-        Dim ZielDateiCab_bin As String = Path.Combine(CC1OrdnerCab, DateiNameCab_ohne_bin & ".bin")
+        Dim ZielDateiCab_bin As String = Path.Combine(CC1Ordner, DateiNameCab_ohne_bin & ".bin")
         Dim vbxCab_001 As New vbxCabFile
         ' The cab is built from the source file itself, not from the decoded and LF-normalised
         ' Inhalt, so it keeps the original bytes and line breaks.

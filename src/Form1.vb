@@ -57,11 +57,9 @@ Partial Public Class Form1
 
     Private ReadOnly Property LANLAVIKJahr As Integer
         Get
-            Dim result As String
-            result = Me.tbxJahr.Text
             ' No range check here. Handlers read this only after LANLAVIKFolder_for_tests2 returned a
             ' folder, which has already rejected years outside 1989 to 2088.
-            Return CInt(Val(result))
+            Return CInt(Val(Me.tbxJahr.Text))
         End Get
     End Property
 

@@ -352,7 +352,7 @@ Public Class clsLANLAVIKOnline
             ' The third argument is True exactly when titleReadOnly is 0, the inverse of the
             ' service flag. Each node is written before its children, so positions follow a
             ' pre-order walk.
-            npkk.Setze_Position(.number, .title, CBool(.titleReadOnly = 0), .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
+            npkk.Setze_Position(.number, .title, .titleReadOnly = 0, .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
             For ix = 0 To .subNodes.Length - 1
                 ' A section may hold subsections, groups, subgroups or repeat positions directly.
                 ' Plain positions are only accepted under a subsection.
@@ -377,7 +377,7 @@ Public Class clsLANLAVIKOnline
         Dim ix As Integer
         With x
 
-            npkk.Setze_Position(.number, .title, CBool(.titleReadOnly = 0), .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
+            npkk.Setze_Position(.number, .title, .titleReadOnly = 0, .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
             For ix = 0 To .subNodes.Length - 1
                 If TypeOf .subNodes(ix) Is ch.crbonline.crbpartner.NPKPosition Then
                     Call p_Download_NPKKapitel_Position_XXX_000(.subNodes(ix))
@@ -399,7 +399,7 @@ Public Class clsLANLAVIKOnline
 
         Dim ix As Integer
         With x
-            npkk.Setze_Position(.number, .title, CBool(.titleReadOnly = 0), .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
+            npkk.Setze_Position(.number, .title, .titleReadOnly = 0, .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
             For ix = 0 To .subNodes.Length - 1
                 If TypeOf .subNodes(ix) Is ch.crbonline.crbpartner.NPKSubPositionGroup Then
                     Call p_Download_NPKKapitel_Position_XXX_X00(.subNodes(ix))
@@ -420,7 +420,7 @@ Public Class clsLANLAVIKOnline
 
         Dim ix As Integer
         With x
-            npkk.Setze_Position(.number, .title, CBool(.titleReadOnly = 0), .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
+            npkk.Setze_Position(.number, .title, .titleReadOnly = 0, .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
             ' Variables are written right after the position that owns them, with its number
             ' passed along.
             If Not .variables Is Nothing Then Call p_Download_NPKKapitel_Position_XXX_Var(.variables, .number)
@@ -444,7 +444,7 @@ Public Class clsLANLAVIKOnline
 
         Dim ix As Integer
         With x
-            npkk.Setze_Position(.number, .title, CBool(.titleReadOnly = 0), .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
+            npkk.Setze_Position(.number, .title, .titleReadOnly = 0, .description, Nothing, Nothing, .hint, .publicationCode, .prodNormCode, .drawingID)
             If Not .variables Is Nothing Then Call p_Download_NPKKapitel_Position_XXX_Var(.variables, .number)
             For ix = 0 To .subNodes.Length - 1
                 If TypeOf .subNodes(ix) Is ch.crbonline.crbpartner.NPKSubposition Then
@@ -467,7 +467,7 @@ Public Class clsLANLAVIKOnline
         Dim ix As Integer
         With x
             ' Only detail subpositions pass a unit; all other levels pass Nothing.
-            npkk.Setze_Position(.number, .title, CBool(.titleReadOnly = 0), .description, Nothing, .unit, .hint, .publicationCode, .prodNormCode, .drawingID)
+            npkk.Setze_Position(.number, .title, .titleReadOnly = 0, .description, Nothing, .unit, .hint, .publicationCode, .prodNormCode, .drawingID)
             If Not .variables Is Nothing Then Call p_Download_NPKKapitel_Position_XXX_Var(.variables, .number)
             ' Subpositions are treated as leaves, so any children are not written.
             If Not .subNodes Is Nothing Then
@@ -1143,7 +1143,6 @@ Public Class clsLANLAVIKOnline
                 End Select
                 'Letzte Version ...
                 Dim vv%()
-                vv = Nothing
                 vv = mLANLAVIKOnline.getEKGVersions(SprComboKt)
                 If vv Is Nothing OrElse vv.Length = 0 Then Return ""
                 Dim jj%
@@ -1190,7 +1189,6 @@ Public Class clsLANLAVIKOnline
         If Versionsjahr < 1989 Or Versionsjahr > 2088 Then
             If Versionsjahr = 0 Then
                 'Letzte Version ...
-                xVersions = Nothing
                 xVersions = mLANLAVIKOnline.getEKGVersions(SprComboKt)
                 If xVersions Is Nothing OrElse xVersions.Length = 0 Then
                     Me.ErrorTitle = ErrorTitle
@@ -1436,8 +1434,7 @@ Public Class clsLANLAVIKOnline
             Bezugsgröße = ekg.Bezugsgrösse(x, p.referenceQuantities(0).unitReference)
         End If
         ' The level code, not p.number, becomes the position number.
-        Dim Postitionsnummer = p.levelCode
-        ekg.Setze_Position(Postitionsnummer, p.title,
+        ekg.Setze_Position(p.levelCode, p.title,
                            Nothing, CostDefinition, Einheit, Hinweis, Bezugsgröße, Nothing)
 
         Dim ix As Integer
@@ -1539,7 +1536,7 @@ Public Class clsLANLAVIKOnline
         End If
 
         Dim sourceChapterNumber$ = ""
-        Dim iDummy% = mLANLAVIKOnline.findProductEntries(Kapitelnummer.ToString, Nothing, SprComboKt, False, sourceChapterNumber)
+        mLANLAVIKOnline.findProductEntries(Kapitelnummer.ToString, Nothing, SprComboKt, False, sourceChapterNumber)
 
         Dim resultOffset As Integer = 0
         ' Nothing assigned to an Integer is 0, so pageSize is passed as 0.

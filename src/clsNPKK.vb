@@ -153,11 +153,6 @@ Public Class clsNPKK
   Public Sub Setze_Position(Nummer As Integer, Suchtitel As String, SuchtitelÄnderbar As Boolean, Text As String, WPos As String,
                             Mengeneinheit As String, Hinweistext As String, PubCode As String, PNInfo As String, BlickfangID As String)
 
-    If SuchtitelÄnderbar = True Then
-      If Not Suchtitel = "Spezifikation" AndAlso Not Suchtitel = "Uebrige" Then
-      End If
-    End If
-
     Dim Ele As Integer
     With Dok.Body
       If .Position Is Nothing Then

@@ -116,13 +116,11 @@ Public Class vbxCabFile
 
     Public Function ExtractFile(ByVal pathCabFile As String, ByVal FilenameInCab As String, ByVal ExpandFolder As String) As Boolean
         Try
-            Dim Erg As Boolean
             Dim wFlags As Integer = 0
             ' A return of 0 is taken as success, and any other value as failure. An exception from
             ' the call also yields False.
             Dim rc As Integer = osExtractFiles(pathCabFile, ExpandFolder, wFlags, FilenameInCab, 0, 0)
-            Erg = (rc = 0)
-            Return Erg
+            Return rc = 0
         Catch ex As Exception
             Return False
         End Try

@@ -80,8 +80,7 @@ L0:
 #Region "Hilfsfunktionen"
 
     Private Function q(ByVal DateiOderPfad As String) As String
-        Dim Erg As String = """" & DateiOderPfad & """"
-        Return Erg
+        Return """" & DateiOderPfad & """"
     End Function
 
     Private Function ShellComputeProgram(ByVal Command As String, ByVal Timeout As Integer) As Boolean
