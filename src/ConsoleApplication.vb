@@ -105,7 +105,7 @@ Public Class ConsoleApplication
     ''' Looks up a key in the parameter lines. The first matching line wins, and a missing key
     ''' returns "". Example: "language = dt" gives key "language" and value "dt".
     ''' </summary>
-    Private Function p_GetPar(command As String) As String
+    Private Function p_GetPar(key As String) As String
         '
         For i As Integer = 0 To Me.ParameterLines.Length - 1
             '
@@ -116,7 +116,7 @@ Public Class ConsoleApplication
                 ' InStr is 1-based, so the key is everything before the first "=". The value keeps
                 ' any later "=" characters.
                 Dim par As String = v.Substring(0, iTrennZeichen - 1).Trim
-                If (par = command) Then Return v.Substring(iTrennZeichen).Trim
+                If (par = key) Then Return v.Substring(iTrennZeichen).Trim
             End If
         Next
         Return ""

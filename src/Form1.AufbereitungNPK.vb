@@ -55,7 +55,7 @@ Partial Public Class Form1
 
                 ' Eleven fields with widths 6,30,30,30,30,4,24,15,15,80,80. Trailing blanks are
                 ' trimmed, and the fields are written tab-separated on one line.
-                Dim ZeileSpasen() As String = {Zeile_PRD2510.Substring(0, 6).TrimEnd, _
+                Dim ZeileSpalten() As String = {Zeile_PRD2510.Substring(0, 6).TrimEnd, _
                                                Zeile_PRD2510.Substring(6, 30).TrimEnd, _
                                                Zeile_PRD2510.Substring(36, 30).TrimEnd, _
                                                Zeile_PRD2510.Substring(66, 30).TrimEnd, _
@@ -68,9 +68,9 @@ Partial Public Class Form1
                                                Zeile_PRD2510.Substring(264, 80).TrimEnd}
 
                 Dim idxZeile As Integer
-                For idxZeile = 0 To ZeileSpasen.Length - 1
+                For idxZeile = 0 To ZeileSpalten.Length - 1
                     If idxZeile > 0 Then sb.Append(vbTab)
-                    sb.Append(ZeileSpasen(idxZeile))
+                    sb.Append(ZeileSpalten(idxZeile))
                 Next
 
                 sb.Append(vbLf)
@@ -148,7 +148,7 @@ Partial Public Class Form1
 
     Private Sub btnDrawing_Click(sender As Object, e As System.EventArgs) Handles btnDrawing.Click
 
-        Dim Ordner As String = LANLAVIKFolder_for_tests2
+        Dim Ordner As String = LANLAVIKFolder_for_tests
         If String.IsNullOrEmpty(Ordner) Then Exit Sub
 
         If LANLAVIKOnline_Connect(WorkstationID, Ordner) <> 0 Then Stop : Exit Sub
@@ -174,7 +174,7 @@ Partial Public Class Form1
 
     Private Sub btnPRDnewStyle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPRDnewStyle.Click
 
-        Dim Ordner As String = LANLAVIKFolder_for_tests2
+        Dim Ordner As String = LANLAVIKFolder_for_tests
         If String.IsNullOrEmpty(Ordner) Then Exit Sub
 
         If LANLAVIKOnline_Connect(WorkstationID, Ordner) <> 0 Then Stop : Exit Sub
@@ -222,9 +222,9 @@ Partial Public Class Form1
 
         ' DateDiff with DateInterval.Second gives whole seconds, which matches the "Sekunden" in
         ' the message.
-        Dim Minutes As Long = DateDiff(DateInterval.Second, Startzeit, Endzeit)
+        Dim Sekunden As Long = DateDiff(DateInterval.Second, Startzeit, Endzeit)
         MsgBox("Die Aufbereitung der NPK-Kapitel ist fertig." & vbNewLine &
-               "Dauer: " & Minutes.ToString & " Sekunden.", MsgBoxStyle.Information)
+               "Dauer: " & Sekunden.ToString & " Sekunden.", MsgBoxStyle.Information)
 
     End Sub
 
@@ -442,9 +442,9 @@ Partial Public Class Form1
         OrdnerCC1 = System.IO.Path.Combine(Ordner, "CC1")
         Dim PRDBinFileName As String = System.IO.Path.Combine(OrdnerCC1, PRDSaveFileName & ".bin")
 
-        Dim PRDfolder As New clsLANLAVIKFileCatalogue
+        Dim LANLAVIKFileCatalogue As New clsLANLAVIKFileCatalogue
         Dim ErrCode As Integer
-        ErrCode = PRDfolder.LANLAVIKFileCat_Save(PRDBinFileName, PRDerstelltTxt)
+        ErrCode = LANLAVIKFileCatalogue.LANLAVIKFileCat_Save(PRDBinFileName, PRDerstelltTxt)
         If ErrCode <> 0 Then
             MsgBox("Fehler beim Speichern der PRD-Datei.", MsgBoxStyle.OkOnly)
             Stop
@@ -462,7 +462,7 @@ Partial Public Class Form1
         PRDSaveFileName = String.Format("LANLAVIK{0}{1}_pr.cc1", Jahr Mod 100, Sprache)
         PRDBinFileName = System.IO.Path.Combine(OrdnerCC1, PRDSaveFileName & ".bin")
 
-        ErrCode = PRDfolder.LANLAVIKFileCat_Save(PRDBinFileName, PRDerstelltTxt)
+        ErrCode = LANLAVIKFileCatalogue.LANLAVIKFileCat_Save(PRDBinFileName, PRDerstelltTxt)
         If ErrCode <> 0 Then
             MsgBox("Fehler beim Speichern der PRD-Datei.", MsgBoxStyle.OkOnly)
             Stop
@@ -515,9 +515,9 @@ Partial Public Class Form1
         Dim NSRSaveFileName As String = String.Format("LANLAVIK{0}{1}_fnsr.cc1", Jahr Mod 100, Sprache)
         Dim NSRBinFileName As String = System.IO.Path.Combine(OrdnerCC1, NSRSaveFileName & ".bin")
 
-        Dim NSRfolder As New clsLANLAVIKFileCatalogue
+        Dim LANLAVIKFileCatalogue As New clsLANLAVIKFileCatalogue
         Dim ErrCode As Integer
-        ErrCode = NSRfolder.LANLAVIKFileCat_Save(NSRBinFileName, NSRerstelltTxt)
+        ErrCode = LANLAVIKFileCatalogue.LANLAVIKFileCat_Save(NSRBinFileName, NSRerstelltTxt)
         If ErrCode <> 0 Then
             MsgBox("Fehler beim Speichern der NSR-Datei.", MsgBoxStyle.OkOnly)
             Stop
@@ -565,8 +565,8 @@ Partial Public Class Form1
         If DateienWS.Length < 1 Then Return Nothing
 
         Dim sb As New System.Text.StringBuilder
-        Dim fileCSDfolder As New clsLANLAVIKFileCatalogue
-        NPKtext = fileCSDfolder.LANLAVIKFileCat_Load(FileCSD)
+        Dim LANLAVIKFileCatalogue As New clsLANLAVIKFileCatalogue
+        NPKtext = LANLAVIKFileCatalogue.LANLAVIKFileCat_Load(FileCSD)
 
         Dim DokCSD As New clsNPKKV
         If Not DokCSD.Dok_set_String(NPKtext) Then Stop
@@ -597,7 +597,7 @@ Partial Public Class Form1
         For Each FileNPK As String In DateienWS
             lblFortschritt.Text = System.IO.Path.GetFileName(FileNPK)
             lblFortschritt.Refresh()
-            NSRtext = fileCSDfolder.LANLAVIKFileCat_Load(FileNPK)
+            NSRtext = LANLAVIKFileCatalogue.LANLAVIKFileCat_Load(FileNPK)
 
             Dim DokNPK As New clsNPKK
             If Not DokNPK.Dok_set_String(NSRtext) Then Stop

@@ -12,7 +12,7 @@ Partial Public Class Form1
 
     ' temporär
     Private Sub btnReinerTextpositionsast_Click(sender As Object, e As EventArgs) Handles btnReinerTextpositionsast.Click
-        Dim Apfel As String = tbxFolderLANLAVIKOnline.Text.Trim
+        Dim Ordner As String = tbxFolderLANLAVIKOnline.Text.Trim
         Dim Jahr As String = tbxJahr.Text.Trim
 
         ' Sprache bestimmen
@@ -30,9 +30,9 @@ Partial Public Class Form1
         End If
 
         ' Ordner kontrollieren
-        Apfel = Path.Combine(Apfel, Jahr)
-        Apfel = Path.Combine(Apfel, Sprache)
-        Dim pfadCC1Ordner As String = Path.Combine(Apfel, "CC1")
+        Ordner = Path.Combine(Ordner, Jahr)
+        Ordner = Path.Combine(Ordner, Sprache)
+        Dim pfadCC1Ordner As String = Path.Combine(Ordner, "CC1")
         If Not Directory.Exists(pfadCC1Ordner) Then
             Debugger.Break()
             Exit Sub
@@ -59,7 +59,7 @@ Partial Public Class Form1
         Dim INSERT_Punkte As Integer = 0
 
         ' durchackern der einzelnen Dateien
-        Dim _LANLAVIKFileCat As New clsLANLAVIKFileCatalogue
+        Dim LANLAVIKFileCatalogue As New clsLANLAVIKFileCatalogue
         Dim pfadCC1Packet As String
         For Each pfadCC1Packet In ArrPfade_CC1Bins
 
@@ -68,7 +68,7 @@ Partial Public Class Form1
             lblFortschritt.Refresh()
 
             ' CC Daten laden
-            Dim InhaltBin As String = _LANLAVIKFileCat.LANLAVIKFileCat_Load(pfadCC1Packet)
+            Dim InhaltBin As String = LANLAVIKFileCatalogue.LANLAVIKFileCat_Load(pfadCC1Packet)
 
             ' Store in CC DOK object
             Dim Dok As New clsNPKK
@@ -168,11 +168,11 @@ Partial Public Class Form1
         ' Ausgabe summieren
         lblFortschritt.Text = ""
         lblFortschritt.Refresh()
-        Dim txtRundssch As String = ""
+        Dim txtRundsch As String = ""
         ' The output lists only groups with no counted entry, one code per line.
         For k As Integer = 0 To u_Rundsch - 1
             If ArrLaVi(k) = 0 Then
-                txtRundssch &= ArrRundsch(k).ToString & vbLf
+                txtRundsch &= ArrRundsch(k).ToString & vbLf
             End If
         Next
         Dim txtLaVi As String = ""
@@ -191,7 +191,7 @@ Partial Public Class Form1
         If Debugger.IsAttached Then Debugger.Break()
 
         ' Ausgabe anzeigen
-        MsgBox(txtRundssch)
+        MsgBox(txtRundsch)
         MsgBox(txtLaVi)
         MsgBox(txtINSERT)
 
@@ -220,10 +220,10 @@ Partial Public Class Form1
         If Jahr_double < 1989 Or Jahr_double > 2088 Then Exit Sub
         Dim Jahr As Integer = CInt(Jahr_double)
 
-        Dim Apfel As String = tbxFolderLANLAVIKOnline.Text.Trim
-        Apfel = Path.Combine(Apfel, Jahr.ToString)
-        Apfel = Path.Combine(Apfel, sprache)
-        lblCRBxxGOrdner.Text = Apfel
+        Dim Ordner As String = tbxFolderLANLAVIKOnline.Text.Trim
+        Ordner = Path.Combine(Ordner, Jahr.ToString)
+        Ordner = Path.Combine(Ordner, sprache)
+        lblCRBxxGOrdner.Text = Ordner
 
     End Sub
     ' Ganz ALT GDB

@@ -90,10 +90,10 @@ Partial Public Class Form1
         Dim DateiNameCab_ohne_bin As String =
             String.Format("LANLAVIK{0:D2}{1}_vnb.cc1", Jahr Mod 100, Sprache)
         Dim ZielDateiCab_bin As String = Path.Combine(CC1Ordner, DateiNameCab_ohne_bin & ".bin")
-        Dim vbxCab_001 As New vbxCabFile
+        Dim CabFile As New vbxCabFile
         ' The cab is built from the source file itself, not from the decoded and LF-normalised
         ' Inhalt, so it keeps the original bytes and line breaks.
-        vbxCab_001.MakeCab_WithOneFile(ZielDateiCab_bin, QuellDatei)
+        CabFile.MakeCab_WithOneFile(ZielDateiCab_bin, QuellDatei)
 
         Dim ZielDateiCab_txt As String
         If My.Application.ProgramWithDialogue Then
@@ -226,11 +226,11 @@ Partial Public Class Form1
 
         'Bei  alleBFZ = True alle Blickfangzeichnungen 1-BFZcount eintragen
         If alleBFZ Then
-            Dim HighstBFZ As Integer = 0
+            Dim HighestBFZ As Integer = 0
             For iBFZ As Integer = 0 To BFZcount - 1
-                If BFZarray(iBFZ) > HighstBFZ Then HighstBFZ = BFZarray(iBFZ)
+                If BFZarray(iBFZ) > HighestBFZ Then HighestBFZ = BFZarray(iBFZ)
             Next
-            BFZcount = HighstBFZ
+            BFZcount = HighestBFZ
             ReDim BFZarray(BFZcount - 1)
             For iBFZ As Integer = 0 To BFZcount - 1
                 BFZarray(iBFZ) = 1 + iBFZ
@@ -333,12 +333,12 @@ Partial Public Class Form1
         'Anfang des Loops
         For Each QuellDatei As String In QuellDateien
             'Neu neue Datei
-            Dim AbleichMitOnline As Boolean
+            Dim AbgleichMitOnline As Boolean
             Dim QuellDateiName As String
             Dim BearbeitungsMsg As String
 
             'Datei gleichen
-            AbleichMitOnline = False
+            AbgleichMitOnline = False
             QuellDateiName = Path.GetFileName(QuellDatei)
             iFile += 1
             BearbeitungsMsg = "  (" &
@@ -350,11 +350,11 @@ Partial Public Class Form1
                 Dim DateiOnline As String = "http://drawings.example/ProgBin_Bau/LANLAVIK/Drawings/" & QuellDateiName
                 Dim readbytes_Online() As Byte = wbcCRBonline.DownloadData(DateiOnline)
                 Dim readbytes_Neu() As Byte = File.ReadAllBytes(QuellDatei)
-                AbleichMitOnline = (readbytes_Online.Length = readbytes_Neu.Length)
-                If AbleichMitOnline Then
+                AbgleichMitOnline = (readbytes_Online.Length = readbytes_Neu.Length)
+                If AbgleichMitOnline Then
                     For ibyte As Integer = 0 To readbytes_Online.Length - 1
                         If readbytes_Online(ibyte) <> readbytes_Neu(ibyte) Then
-                            AbleichMitOnline = False
+                            AbgleichMitOnline = False
                             Exit For
                         End If
                     Next ibyte
@@ -363,10 +363,10 @@ Partial Public Class Form1
             Catch ex As Exception
                 ' A failed download, for example a missing online file, counts as different, so
                 ' the local file is copied.
-                AbleichMitOnline = False
+                AbgleichMitOnline = False
             End Try
             'If abgleich dann Datei kopieren
-            If Not AbleichMitOnline Then
+            If Not AbgleichMitOnline Then
                 Dim ZielDatei As String = Path.Combine(BFZ_New_Ordner, QuellDateiName)
                 ' File.Copy does not overwrite. This cannot collide here, because Drawings_New was
                 ' created empty and every source name is unique.
@@ -525,7 +525,7 @@ Partial Public Class Form1
 
     Private Sub BFZ_Downloaden(Optional alleBFZ As Boolean = False)
 
-        Dim Ordner As String = LANLAVIKFolder_for_tests2
+        Dim Ordner As String = LANLAVIKFolder_for_tests
         If String.IsNullOrEmpty(Ordner) Then Exit Sub
 
         If LANLAVIKOnline_Connect(WorkstationID, Ordner) <> 0 Then Stop : Exit Sub
@@ -540,7 +540,7 @@ Partial Public Class Form1
         Stop
 
         'Ordner(Pfad) definieren, bei Bedarf entpacken, solange ungültig bitten.
-        Dim LANLAVIKFolder As String = LANLAVIKFolder_for_tests2
+        Dim LANLAVIKFolder As String = LANLAVIKFolder_for_tests
         If String.IsNullOrEmpty(LANLAVIKFolder) Then Exit Sub
 
         '<jjjj>
@@ -573,9 +573,9 @@ Partial Public Class Form1
             Stop
             Exit Sub
         End If
-        Dim NPKK_Datei_fvnb As String =
+        Dim NPKKV_Datei As String =
             Path.Combine(KapitelNPKkv_inputFolder, String.Format("LANLAVIK{0}{1}_csd.cc1.bin", Jahr Mod 100, Sprache))
-        If Not File.Exists(NPKK_Datei_fvnb) Then
+        If Not File.Exists(NPKKV_Datei) Then
             Stop
             Exit Sub
         End If
@@ -594,22 +594,22 @@ Partial Public Class Form1
 
         'Kapitelverzeichnis mit Nummerierung anreichern und Stringbuilder ergänzen
 
-        Dim LANLAVIKFileCat3 As New clsLANLAVIKFileCatalogue
-        Dim InhaltGesamt3 As String = LANLAVIKFileCat3.LANLAVIKFileCat_Load(NPKK_Datei_fvnb)
-        Dim NPKKKV3 As New clsNPKKV
-        If Not NPKKKV3.Dok_set_String(InhaltGesamt3) Then Stop
+        Dim LANLAVIKFileCatalogue As New clsLANLAVIKFileCatalogue
+        Dim InhaltNPKKV As String = LANLAVIKFileCatalogue.LANLAVIKFileCat_Load(NPKKV_Datei)
+        Dim NPKKV As New clsNPKKV
+        If Not NPKKV.Dok_set_String(InhaltNPKKV) Then Stop
 
         ' Group and subgroup lines have two tabs after the three-digit number, so the column that
         ' chapter and position lines use for the year or position is empty.
-        For iGruppe As Integer = 0 To NPKKKV3.Dok.Body.Gliederungen.Gliederung.Length - 1
-            Dim Gruppe As Integer = CInt(NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).Nummer)
+        For iGruppe As Integer = 0 To NPKKV.Dok.Body.Gliederungen.Gliederung.Length - 1
+            Dim Gruppe As Integer = CInt(NPKKV.Dok.Body.Gliederungen.Gliederung(iGruppe).Nummer)
             ' Line feeds inside texts become NBSP (Chr(160)) so each entry stays on one line when
             ' the builder is split into lines below.
-            Dim GruppeText As String = Replace(NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).Text, vbLf, Chr(160))
+            Dim GruppeText As String = Replace(NPKKV.Dok.Body.Gliederungen.Gliederung(iGruppe).Text, vbLf, Chr(160))
             stbNPKAllesNummern.AppendLine(Gruppe.ToString("D3") & vbTab & vbTab & GruppeText)
-            For iUGruppe As Integer = 0 To NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung.Length - 1
-                Dim UGruppe As Integer = CInt(NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung(iUGruppe).Nummer)
-                Dim UGruppeText As String = Replace(NPKKKV3.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung(iUGruppe).Text, vbLf, Chr(160))
+            For iUGruppe As Integer = 0 To NPKKV.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung.Length - 1
+                Dim UGruppe As Integer = CInt(NPKKV.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung(iUGruppe).Nummer)
+                Dim UGruppeText As String = Replace(NPKKV.Dok.Body.Gliederungen.Gliederung(iGruppe).UnterGliederung(iUGruppe).Text, vbLf, Chr(160))
                 stbNPKAllesNummern.AppendLine(UGruppe.ToString("D3") & vbTab & vbTab & UGruppeText)
             Next
         Next
@@ -617,7 +617,7 @@ Partial Public Class Form1
         For Each NPKK_Datei_Einzeln As String In NPKK_Dateien
             lblFortschritt.Text = Path.GetFileName(NPKK_Datei_Einzeln)
             lblFortschritt.Refresh()
-            Dim InhaltNPKKaktuellFile As String = LANLAVIKFileCat3.LANLAVIKFileCat_Load(NPKK_Datei_Einzeln)
+            Dim InhaltNPKKaktuellFile As String = LANLAVIKFileCatalogue.LANLAVIKFileCat_Load(NPKK_Datei_Einzeln)
 
             'NPKK-Objekt definieren und inhalt prüfen
             Dim NPKKaktuell As New clsNPKK
@@ -677,8 +677,8 @@ Partial Public Class Form1
         File.WriteAllLines(FolderDataOutput, NPKallesNummernSplit)
 
         'Zieldateien als .cc1 sichern
-        Dim CC1FileCabFile As New vbxCabFile
-        CC1FileCabFile.MakeCab_WithOneFile(CC1DateiOutput, FolderDataOutput)
+        Dim CabFile As New vbxCabFile
+        CabFile.MakeCab_WithOneFile(CC1DateiOutput, FolderDataOutput)
 
         MsgBox("Die Datei ist kreiert.", MsgBoxStyle.Information, "NPK Kapitelverzeichnis mit Stichwortregister")
 
@@ -688,7 +688,7 @@ Partial Public Class Form1
         Stop
 
         'Ordner(Pfad) definieren, bei Bedarf entpacken, solange ungültig bitten.
-        Dim LANLAVIKFolder As String = LANLAVIKFolder_for_tests2
+        Dim LANLAVIKFolder As String = LANLAVIKFolder_for_tests
         If String.IsNullOrEmpty(LANLAVIKFolder) Then Exit Sub
 
         '<jjjj>
@@ -727,8 +727,8 @@ Partial Public Class Form1
         Dim BHB2520_CC1 As String = Path.Combine(LANLAVIK_Folder, DateinameMain & ".bin")
 
         'Verzeichnis mit Ziel als .cc1 sichern
-        Dim CC1FileCabFile As New vbxCabFile
-        CC1FileCabFile.MakeCab_WithOneFile(BHB2520_CC1, BHB2520_Datei)
+        Dim CabFile As New vbxCabFile
+        CabFile.MakeCab_WithOneFile(BHB2520_CC1, BHB2520_Datei)
 
         MsgBox("Die Datei ist kreiert.", MsgBoxStyle.Information, "Verbindung NPK mit BKP")
     End Sub

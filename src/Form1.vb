@@ -50,14 +50,14 @@ Partial Public Class Form1
             If (Me.rbnEn.Checked) Then Return "en"
 
             ' Nothing when no language is selected. Handlers only get here after
-            ' LANLAVIKFolder_for_tests2 has refused that case.
+            ' LANLAVIKFolder_for_tests has refused that case.
             Return Nothing
         End Get
     End Property
 
     Private ReadOnly Property LANLAVIKJahr As Integer
         Get
-            ' No range check here. Handlers read this only after LANLAVIKFolder_for_tests2 returned a
+            ' No range check here. Handlers read this only after LANLAVIKFolder_for_tests returned a
             ' folder, which has already rejected years outside 1989 to 2088.
             Return CInt(Val(Me.tbxJahr.Text))
         End Get
@@ -69,7 +69,7 @@ Partial Public Class Form1
     ''' </summary>
     ''' <value>The folder, depending on form settings</value>
     ''' <returns>The folder as string.</returns>
-    Private ReadOnly Property LANLAVIKFolder_for_tests2 As String
+    Private ReadOnly Property LANLAVIKFolder_for_tests As String
         Get
             Dim subfolder As String
             Dim folder As String
@@ -194,7 +194,7 @@ Partial Public Class Form1
     Private Sub Anmelden_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
     Anmelden.Click
         Dim folder As String
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0. Connect:
         Const isForDemoOrAbo As Short = 1
@@ -224,7 +224,7 @@ Partial Public Class Form1
         Dim folder As String
         Dim result As Integer
 
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0. Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -246,7 +246,7 @@ Partial Public Class Form1
         Dim jahr As Integer
         Dim result As Integer
 
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0. Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -270,7 +270,7 @@ Partial Public Class Form1
         Dim result As Integer
 
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Get Kapitelnummer:
         kapitelNr = CInt(Math.Max(Math.Min(Val(Me.tbxKapitelNr.Text), 800), 0))
@@ -303,7 +303,7 @@ Partial Public Class Form1
         Dim result As Integer
 
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -339,7 +339,7 @@ Partial Public Class Form1
         Dim result As Integer
 
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -364,7 +364,7 @@ Partial Public Class Form1
         Dim result As Integer
 
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -400,7 +400,7 @@ Partial Public Class Form1
 
         Debugger.Break()
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -425,7 +425,7 @@ Partial Public Class Form1
 
         Debugger.Break()
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -448,7 +448,7 @@ Partial Public Class Form1
         Dim result As Integer
 
         '0. Get specimen folder:
-        folder = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        folder = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         '0.1 Connect:
         result = LANLAVIKOnline_Connect(WorkstationID, folder)
@@ -470,7 +470,7 @@ Partial Public Class Form1
 
         Debugger.Break()
         '0. Get specimen folder:
-        Dim folder As String = LANLAVIKFolder_for_tests2 : If (String.IsNullOrEmpty(folder)) Then Exit Sub
+        Dim folder As String = LANLAVIKFolder_for_tests : If (String.IsNullOrEmpty(folder)) Then Exit Sub
 
         Dim path_formulare As String = Combine(folder, "PRD2510")
         Dim path_domus As String = Combine(folder, "PRD2520")

@@ -79,7 +79,7 @@ Public Class clsLANLAVIKOnline
 
         Dim SprComboKt As ch.crbonline.crbpartner.TLanguage = ch.crbonline.crbpartner.TLanguage.Deutsch
 
-        Dim CRBid$, Filename$
+        Dim pathFile$, Filename$
         Dim xx As ch.crbonline.crbpartner.NPKGliederungStructure
         Dim xxx As ch.crbonline.crbpartner.NPKGliederung
 
@@ -136,8 +136,8 @@ Public Class clsLANLAVIKOnline
         ' catalogue then goes to the CC1 subfolder with ".bin" appended, e.g.
         ' "CC1\LANLAVIK11de_csd.cc1.bin".
         If Not My.Application.ProgramWithDialogue Then
-            CRBid = Download_NPKKapitelVerzeichnis_Datei(Sprache, Versionsjahr, LANLAVIKFolder)
-            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+            pathFile = Download_NPKKapitelVerzeichnis_Datei(Sprache, Versionsjahr, LANLAVIKFolder)
+            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
             Return 0
         End If
 
@@ -148,9 +148,9 @@ Public Class clsLANLAVIKOnline
         End If
 
         Dim Folder As String = System.IO.Path.Combine(LANLAVIKFolder, SubFolderName)
-        CRBid = Download_NPKKapitelVerzeichnis_Datei(Sprache, Versionsjahr, Folder)
-        CRBid &= ".bin"
-        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+        pathFile = Download_NPKKapitelVerzeichnis_Datei(Sprache, Versionsjahr, Folder)
+        pathFile &= ".bin"
+        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
 
         Return 0
 
@@ -249,7 +249,7 @@ Public Class clsLANLAVIKOnline
         Dim SprComboKt As ch.crbonline.crbpartner.TLanguage = ch.crbonline.crbpartner.TLanguage.Deutsch
 
         Dim xx As ch.crbonline.crbpartner.NPKChapter
-        Dim CRBid$, Filename$
+        Dim pathFile$, Filename$
 
         Select Case Sprache
             Case "de"
@@ -294,8 +294,8 @@ Public Class clsLANLAVIKOnline
         XMLString = p_XMLFilestringNotStructured(XMLString)
 
         If Not My.Application.ProgramWithDialogue Then
-            CRBid = Download_NPKKapitel_Datei(Kapitelnummer, Sprache, Versionsjahr, LANLAVIKFolder)
-            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+            pathFile = Download_NPKKapitel_Datei(Kapitelnummer, Sprache, Versionsjahr, LANLAVIKFolder)
+            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
             Return 0
         End If
 
@@ -305,9 +305,9 @@ Public Class clsLANLAVIKOnline
         End If
 
         Dim Folder As String = System.IO.Path.Combine(LANLAVIKFolder, SubFolderName)
-        CRBid = Download_NPKKapitel_Datei(Kapitelnummer, Sprache, Versionsjahr, Folder)
-        CRBid &= ".bin"
-        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+        pathFile = Download_NPKKapitel_Datei(Kapitelnummer, Sprache, Versionsjahr, Folder)
+        pathFile &= ".bin"
+        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
 
         Return 0
 
@@ -634,34 +634,33 @@ Public Class clsLANLAVIKOnline
     ''' </summary>
     Private Sub Speichere_Blickfangzeichnung_tiff(pathFile$, Bytes() As Byte)
 
-        Dim Height%
+        Dim Hoehe%
         Dim fms As New MemoryStream(Bytes)
-        Dim fctn0 As New System.Drawing.Bitmap(fms)
+        Dim Bild As New System.Drawing.Bitmap(fms)
 
         'Tiff-Datei hinzufügen ...
         pathFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(pathFile), "agd" & System.IO.Path.GetFileName(pathFile))
-        fctn0.Save(pathFile, System.Drawing.Imaging.ImageFormat.Tiff)
+        Bild.Save(pathFile, System.Drawing.Imaging.ImageFormat.Tiff)
 
         Dim h% = 96
-        Dim fctn As System.Drawing.Image = fctn0
-        Dim a As Integer
+        Dim Breite As Integer
         ' The division is floating point and the result is rounded into an Integer. 400×300 gives
         ' 96×72, and 200×500 gives 38×96 (96 / 500 × 200 = 38.4).
-        If fctn.Width >= fctn.Height Then
-            a = h
-            Height = h / fctn.Width * fctn.Height
+        If Bild.Width >= Bild.Height Then
+            Breite = h
+            Hoehe = h / Bild.Width * Bild.Height
         Else
-            Height = h
-            a = h / fctn.Height * fctn.Width
+            Hoehe = h
+            Breite = h / Bild.Height * Bild.Width
         End If
-        Dim sz As New System.Drawing.Size(a, Height)
-        Dim fctn1 As New System.Drawing.Bitmap(fctn, sz)
+        Dim sz As New System.Drawing.Size(Breite, Hoehe)
+        Dim Vorschaubild As New System.Drawing.Bitmap(Bild, sz)
 
         ' "…\agd123.tif" becomes "…\agd123.jpg.bin".
         Dim f$ = System.IO.Path.ChangeExtension(pathFile, "jpg") & ".bin"
-        fctn1.Save(f, System.Drawing.Imaging.ImageFormat.Jpeg)
-        fctn1.Dispose()
-        fctn0.Dispose()
+        Vorschaubild.Save(f, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Vorschaubild.Dispose()
+        Bild.Dispose()
         fms.Dispose()
 
     End Sub
@@ -1011,7 +1010,7 @@ Public Class clsLANLAVIKOnline
 
         Dim SprComboKt As ch.crbonline.crbpartner.TLanguage = ch.crbonline.crbpartner.TLanguage.Deutsch
 
-        Dim CRBid$, Filename$
+        Dim pathFile$, Filename$
         Dim x As ch.crbonline.crbpartner.BKPStructure
         Dim xVersions%()
 
@@ -1087,8 +1086,8 @@ Public Class clsLANLAVIKOnline
         XMLString = p_XMLFilestringNotStructured(XMLString)
 
         If Not My.Application.ProgramWithDialogue Then
-            CRBid = Download_BKP_Datei(BKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
-            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+            pathFile = Download_BKP_Datei(BKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
+            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
             Return 0
         End If
 
@@ -1099,9 +1098,9 @@ Public Class clsLANLAVIKOnline
 
         ' Unlike the NPK files, the .bin file goes straight into LANLAVIKFolder, not into a CC1
         ' subfolder.
-        CRBid = Download_BKP_Datei(BKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
-        CRBid &= ".bin"
-        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+        pathFile = Download_BKP_Datei(BKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
+        pathFile &= ".bin"
+        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
 
         Return 0
 
@@ -1167,7 +1166,7 @@ Public Class clsLANLAVIKOnline
 
         Dim SprComboKt As ch.crbonline.crbpartner.TLanguage = ch.crbonline.crbpartner.TLanguage.Deutsch
 
-        Dim CRBid$, Filename$
+        Dim pathFile$, Filename$
         Dim xx As ch.crbonline.crbpartner.EKGStructure
         Dim xVersions%()
 
@@ -1226,8 +1225,8 @@ Public Class clsLANLAVIKOnline
         XMLString = p_XMLFilestringNotStructured(XMLString)
 
         If Not My.Application.ProgramWithDialogue Then
-            CRBid = Download_EKG_Datei(Sprache, Versionsjahr, LANLAVIKFolder)
-            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+            pathFile = Download_EKG_Datei(Sprache, Versionsjahr, LANLAVIKFolder)
+            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
             Return 0
         End If
 
@@ -1236,9 +1235,9 @@ Public Class clsLANLAVIKOnline
             System.IO.File.WriteAllText(System.IO.Path.Combine(LANLAVIKFolder, "(xml)" & Filename & ".xml"), XMLString)
         End If
 
-        CRBid = Download_EKG_Datei(Sprache, Versionsjahr, LANLAVIKFolder)
-        CRBid &= ".bin"
-        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+        pathFile = Download_EKG_Datei(Sprache, Versionsjahr, LANLAVIKFolder)
+        pathFile &= ".bin"
+        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
 
         Return 0
 
@@ -1313,7 +1312,7 @@ Public Class clsLANLAVIKOnline
         Dim ErrorTitle$ = "Fehler Download " & eBKPTyp
 
         Dim SprComboKt As ch.crbonline.crbpartner.TLanguage = ch.crbonline.crbpartner.TLanguage.Deutsch
-        Dim CRBid$, Filename$
+        Dim pathFile$, Filename$
         Dim x As ch.crbonline.crbpartner.eBKP_Structure
         Dim xVersions%()
 
@@ -1386,8 +1385,8 @@ Public Class clsLANLAVIKOnline
         XMLString = p_XMLFilestringNotStructured(XMLString)
 
         If Not My.Application.ProgramWithDialogue Then
-            CRBid = Download_eBKP_Datei(eBKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
-            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+            pathFile = Download_eBKP_Datei(eBKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
+            mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
             Return 0
         End If
 
@@ -1396,9 +1395,9 @@ Public Class clsLANLAVIKOnline
             System.IO.File.WriteAllText(System.IO.Path.Combine(LANLAVIKFolder, "(xml)" & Filename & ".xml"), XMLString)
         End If
 
-        CRBid = Download_eBKP_Datei(eBKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
-        CRBid &= ".bin"
-        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(CRBid, XMLString)
+        pathFile = Download_eBKP_Datei(eBKPTyp, Sprache, Versionsjahr, LANLAVIKFolder)
+        pathFile &= ".bin"
+        mLANLAVIKFileCatalogue.LANLAVIKFileCat_Save(pathFile, XMLString)
 
         Return 0
 

@@ -15,16 +15,16 @@ Public Class clsNPKK
   ''' <param name="Nummer">Kapitelnummer (2-stellig)</param>
   ''' <param name="Titel">Kapiteltitel</param>
   ''' <param name="Sprache">Zweistellige Codierung für die Dokumentsprache</param>
-  ''' <param name="Verionsjahr">Jahr des zugehörigen Verzeichnisses</param>
+  ''' <param name="Versionsjahr">Jahr des zugehörigen Verzeichnisses</param>
   ''' <param name="Ausgabejahr">Jahr der Kapitelausgabe</param>
-  Public Sub Setze_Kapitel(Nummer As Integer, Titel As String, Sprache As String, Verionsjahr As Integer, Ausgabejahr As Integer)
+  Public Sub Setze_Kapitel(Nummer As Integer, Titel As String, Sprache As String, Versionsjahr As Integer, Ausgabejahr As Integer)
     ' Numbers are stored as plain decimal text without padding. Chapter 5 becomes "5", not "05",
     ' even though a two-digit number is expected.
     With Dok.Head.Kapitel
       .Nummer = Nummer.ToString
       .Titel = Titel
       .Sprache = Sprache
-      .Versionsjahr = Verionsjahr.ToString
+      .Versionsjahr = Versionsjahr.ToString
       .Ausgabejahr = Ausgabejahr.ToString
     End With
   End Sub
