@@ -1377,8 +1377,7 @@ Public Class clsLANLAVIKOnline
             Call Download_eBKP_Position(x.subNodes(i))
         Next
 
-        ' This runs before the dialogue check, so the order log is written and the message box can
-        ' appear in both modes.
+        ' This runs before the dialogue check, so the order log is written in both modes.
         Call eBKP_TesteCodeReihenfolge(ekg, eBKPTyp, Versionsjahr, LANLAVIKFolder)
 
         Dim XMLString As String = ekg.Dok_as_String()
@@ -1534,13 +1533,13 @@ Public Class clsLANLAVIKOnline
             Return -1
         End If
 
-        Dim sourceChapterNumber$ = ""
-        mLANLAVIKOnline.findProductEntries(Kapitelnummer.ToString, Nothing, SprComboKt, False, sourceChapterNumber)
+        Dim resultSet$ = ""
+        mLANLAVIKOnline.findProductEntries(Kapitelnummer.ToString, Nothing, SprComboKt, False, resultSet)
 
         Dim resultOffset As Integer = 0
         ' Nothing assigned to an Integer is 0, so pageSize is passed as 0.
         Dim pageSize As Integer = Nothing
-        x = mLANLAVIKOnline.getProductEntryResults(sourceChapterNumber, resultOffset, pageSize)
+        x = mLANLAVIKOnline.getProductEntryResults(resultSet, resultOffset, pageSize)
         If x Is Nothing Then
             Me.ErrorTitle = ErrorTitle
             Me.ErrorText = "Problem beim Download."
